@@ -14,9 +14,9 @@ Public Class FrmLorraTix
 
         Dim result As Integer = Asc(e.KeyChar)
 
-        ' Only key codes 48 to 57, the digits 0 to 9, get through. Every other key, Backspace
-        ' included, is marked handled and dropped.
-        If result < 48 Or result > 57 Then
+        ' Only key codes 48 to 57, the digits 0 to 9, and Backspace (8) get through. Every other
+        ' key is marked handled and dropped.
+        If (result < 48 Or result > 57) And result <> 8 Then
 
             e.Handled = True
 
@@ -154,7 +154,8 @@ Public Class FrmLorraTix
                     .Rows(0).Cells("ResultTime").Value = Trim(m_Dataset.Tables(0).Rows(0)("ResultDateTime").ToString)
                     .Rows(0).Cells("UnitId").Value = Trim(m_Dataset.Tables(0).Rows(0)("UnitId").ToString)
                     .Rows(0).Cells("Unit").Value = Trim(m_Dataset.Tables(0).Rows(0)("Unit").ToString)
-                    m_temp = Trim(m_Dataset.Tables(0).Rows(0)("ShortDescription").ToString)
+                    ' ShortDescription1 is the parameter type's; ShortDescription is SystemType's.
+                    m_temp = Trim(m_Dataset.Tables(0).Rows(0)("ShortDescription1").ToString)
                     ' Picks which of the first two rows holds the torque limits and which the
                     ' angle limits, going by the description on row 0. If it contains "Ang"
                     ' anywhere, row 1 is torque and row 0 is angle; otherwise it is the reverse.
@@ -254,6 +255,8 @@ Public Class FrmLorraTix
                 .Columns("ToolSerialNo").AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
                 .Columns.Add("Identifier", "Identifier")
                 .Columns("Identifier").AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
+                ' Row 0, the one LoadGrid writes into; the new-row placeholder keeps no values.
+                .Rows.Add()
             End With
 
         Catch ex As Exception

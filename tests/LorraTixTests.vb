@@ -65,4 +65,40 @@ Public Class LorraTixTests
         Assert.Equal(message, MessageOf(Sub() connected = ModCommon.CreteDbConnection()))
         Assert.False(connected)
     End Sub
+
+    <Fact>
+    Public Sub ChoosingAnIdWhoseAngleRowComesFirstShowsItsValues()
+        Dim form = ShownForm()
+        form.CboResultID.SelectedItem = "1002"
+        Dim row = form.DgvDisplay.Rows(0)
+        Dim shown = {"TorqueUSL", "TorqueLSL", "Torque", "TorqueStatus", "AngleUSL", "AngleLSL", "Angle",
+                     "AngleStatus", "Status", "ToolSerialNo"}.Select(Function(name) CStr(row.Cells(name).Value))
+        Assert.Equal({"11", "9", "11.4", "HIGH", "60", "30", "60", "OK", "RESULT_NOK", "SN-100874"}, shown)
+    End Sub
+
+    <Fact>
+    Public Sub BothLimitsAreInclusive()
+        m_Form = New FrmLorraTix()
+        Dim okNtOk = GetType(FrmLorraTix).GetMethod("OkNtOk", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim status = Function(value As Double) CStr(okNtOk.Invoke(m_Form, New Object() {50.0, 40.0, value}))
+        Assert.Equal({"OK", "OK", "HIGH", "LOW"}, {status(50), status(40), status(50.1), status(39.9)})
+    End Sub
+
+    <Fact>
+    Public Sub AnIdWithNoUnitAsksForAnIdFromTheList()
+        Dim form = ShownForm()
+        Assert.Equal("Select Result id from list", MessageOf(Sub() form.CboResultID.SelectedItem = "1004"))
+    End Sub
+
+    <Fact>
+    Public Sub OnlyDigitsAndBackspaceGetIntoTheResultIdBox()
+        m_Form = New FrmLorraTix()
+        Dim onKeyPress = GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim dropped = Function(key As Char)
+                          Dim e As New KeyPressEventArgs(key)
+                          onKeyPress.Invoke(m_Form.CboResultID, {e})
+                          Return e.Handled
+                      End Function
+        Assert.Equal({True, False, False}, {dropped("a"c), dropped("7"c), dropped(ChrW(8))})
+    End Sub
 End Class
