@@ -173,11 +173,12 @@ Public Class FrmLorraTix
                     .Rows(0).Cells("TorqueLSL").Value = Trim(m_Dataset.Tables(0).Rows(m_index_Torque)("LimitLow").ToString)
                     .Rows(0).Cells("Torque").Value = Trim(m_Dataset.Tables(0).Rows(0)("FinalTorque").ToString)
                     ' Val reads the leading number and gives 0 for empty text, which is what a
-                    ' NULL column becomes after ToString. A missing limit or value therefore
-                    ' counts as 0. Val takes only "." as the decimal point, so "12,5" gives 12.
-                    .Rows(0).Cells("TorqueStatus").Value = OkNtOk(Val(m_Dataset.Tables(0).Rows(m_index_Torque)("LimitHigh").ToString), _
-                                                                  Val(m_Dataset.Tables(0).Rows(m_index_Torque)("LimitLow").ToString), _
-                                                                  Val(m_Dataset.Tables(0).Rows(m_index_Torque)("FinalTorque").ToString))
+                    ' NULL column becomes as text. A missing limit or value therefore counts as 0.
+                    ' Val takes only "." as the decimal point, so numbers become text in the
+                    ' invariant culture, whatever the machine's culture.
+                    .Rows(0).Cells("TorqueStatus").Value = OkNtOk(Val(Convert.ToString(m_Dataset.Tables(0).Rows(m_index_Torque)("LimitHigh"), Globalization.CultureInfo.InvariantCulture)), _
+                                                                  Val(Convert.ToString(m_Dataset.Tables(0).Rows(m_index_Torque)("LimitLow"), Globalization.CultureInfo.InvariantCulture)), _
+                                                                  Val(Convert.ToString(m_Dataset.Tables(0).Rows(m_index_Torque)("FinalTorque"), Globalization.CultureInfo.InvariantCulture)))
 
 
 
@@ -185,9 +186,9 @@ Public Class FrmLorraTix
                     .Rows(0).Cells("AngleUSL").Value = Trim(m_Dataset.Tables(0).Rows(m_index_angle)("LimitHigh").ToString)
                     .Rows(0).Cells("AngleLSL").Value = Trim(m_Dataset.Tables(0).Rows(m_index_angle)("LimitLow").ToString)
                     .Rows(0).Cells("Angle").Value = Trim(m_Dataset.Tables(0).Rows(0)("FinalAngle").ToString)
-                    .Rows(0).Cells("AngleStatus").Value = OkNtOk(Val(m_Dataset.Tables(0).Rows(m_index_angle)("LimitHigh").ToString), _
-                                                                  Val(m_Dataset.Tables(0).Rows(m_index_angle)("LimitLow").ToString), _
-                                                                  Val(m_Dataset.Tables(0).Rows(m_index_angle).Item("FinalAngle").ToString))
+                    .Rows(0).Cells("AngleStatus").Value = OkNtOk(Val(Convert.ToString(m_Dataset.Tables(0).Rows(m_index_angle)("LimitHigh"), Globalization.CultureInfo.InvariantCulture)), _
+                                                                  Val(Convert.ToString(m_Dataset.Tables(0).Rows(m_index_angle)("LimitLow"), Globalization.CultureInfo.InvariantCulture)), _
+                                                                  Val(Convert.ToString(m_Dataset.Tables(0).Rows(m_index_angle).Item("FinalAngle"), Globalization.CultureInfo.InvariantCulture)))
 
                     ' The status constant is shown as stored, untranslated.
                     .Rows(0).Cells("Status").Value = Trim(m_Dataset.Tables(0).Rows(0)("LanguageConstant").ToString)

@@ -61,7 +61,7 @@ Module ModCommon
                     While Not .AtEndOfStream
                         szStr = .ReadLine
                         ' Any line without a colon stops the load and returns False.
-                        If InStr(1, szStr, ":") = 0 Then MessageBox.Show("Config File is not proper.") : Exit Function
+                        If InStr(1, szStr, ":") = 0 Then MessageBox.Show("Config File is not proper.") : .Close() : Exit Function
                         ' Everything after the first colon is kept and trimmed, so the value
                         ' itself may contain colons; "DSN: Sales" gives "Sales".
                         szStr = Mid$(szStr, InStr(1, szStr, ":") + 1, Len(szStr))

@@ -9,10 +9,12 @@ Public Class LorraTixTests
     Private ReadOnly m_ConfigFile As String = Path.Combine(Application.StartupPath, "DSNConfig.Inf")
     Private ReadOnly m_GoodConfig As String = File.ReadAllText(m_ConfigFile)
     Private m_Form As FrmLorraTix
+    Private ReadOnly m_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         File.WriteAllText(m_ConfigFile, m_GoodConfig)
         If m_Form IsNot Nothing Then m_Form.Dispose()
+        Threading.Thread.CurrentThread.CurrentCulture = m_Culture
     End Sub
 
     ' Shows the form, which connects and fills the Result ID list in its Load.
@@ -66,14 +68,19 @@ Public Class LorraTixTests
         Assert.False(connected)
     End Sub
 
-    <Fact>
-    Public Sub ChoosingAnIdWhoseAngleRowComesFirstShowsItsValues()
+    ' Under a culture whose decimal separator is a comma the status must still read 11.4 as
+    ' above USL 11.
+    <Theory>
+    <InlineData("en-US", "11.4")>
+    <InlineData("de-DE", "11,4")>
+    Public Sub ChoosingAnIdWhoseAngleRowComesFirstShowsItsValues(ByVal culture As String, ByVal torque As String)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(culture)
         Dim form = ShownForm()
         form.CboResultID.SelectedItem = "1002"
         Dim row = form.DgvDisplay.Rows(0)
         Dim shown = {"TorqueUSL", "TorqueLSL", "Torque", "TorqueStatus", "AngleUSL", "AngleLSL", "Angle",
                      "AngleStatus", "Status", "ToolSerialNo"}.Select(Function(name) CStr(row.Cells(name).Value))
-        Assert.Equal({"11", "9", "11.4", "HIGH", "60", "30", "60", "OK", "RESULT_NOK", "SN-100874"}, shown)
+        Assert.Equal({"11", "9", torque, "HIGH", "60", "30", "60", "OK", "RESULT_NOK", "SN-100874"}, shown)
     End Sub
 
     <Fact>
