@@ -33,7 +33,6 @@ Module ModCommon
 
             Dim szFileName As String
             Dim szStr As String
-            Dim szDSN As String
             Dim I As Integer
             Dim szCnn As String
 
@@ -42,11 +41,9 @@ Module ModCommon
             Dim sz_DbPassword As String
             szCnn = ""
             szFileName = ""
-            szDSN = ""
             sz_DbName = ""
             sz_DBUser = ""
             sz_DbPassword = ""
-            szDSN = ""
             fs = CreateObject("Scripting.FileSystemObject")
 
             szFileName = Application.StartupPath & "\DSNConfig.Inf"
