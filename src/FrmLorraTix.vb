@@ -70,7 +70,6 @@ Public Class FrmLorraTix
 
     Private Sub LoadGrid(ByVal s_ResultId As Integer)
         Dim m_Dataset As DataSet
-        Dim m_String_Torque As String
         Dim m_index_Torque As Integer
         Dim m_index_angle As Integer
         Dim m_String As String
