@@ -12,11 +12,11 @@ Public Class FrmLorraTix
 
     Private Sub CboResultID_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles CboResultID.KeyPress
 
-        Dim result As Integer = Asc(e.KeyChar)
+        Dim m_KeyCode As Integer = Asc(e.KeyChar)
 
         ' Only key codes 48 to 57, the digits 0 to 9, and Backspace (8) get through. Every other
         ' key is marked handled and dropped.
-        If (result < 48 Or result > 57) And result <> 8 Then
+        If (m_KeyCode < 48 Or m_KeyCode > 57) And m_KeyCode <> 8 Then
 
             e.Handled = True
 
