@@ -73,12 +73,12 @@ Public Class FrmLorraTix
         Dim m_index_Torque As Integer
         Dim m_index_angle As Integer
         Dim m_String As String
-        Dim m_temp As String
+        Dim m_ParameterType As String
 
 
         Try
 
-            m_temp = ""
+            m_ParameterType = ""
             m_index_Torque = 0
             m_index_angle = 0
             ' Three selects joined by UNION differ only in the ResultValue table they join
@@ -154,13 +154,13 @@ Public Class FrmLorraTix
                     .Rows(0).Cells("UnitId").Value = Trim(m_Dataset.Tables(0).Rows(0)("UnitId").ToString)
                     .Rows(0).Cells("Unit").Value = Trim(m_Dataset.Tables(0).Rows(0)("Unit").ToString)
                     ' ShortDescription1 is the parameter type's; ShortDescription is SystemType's.
-                    m_temp = Trim(m_Dataset.Tables(0).Rows(0)("ShortDescription1").ToString)
+                    m_ParameterType = Trim(m_Dataset.Tables(0).Rows(0)("ShortDescription1").ToString)
                     ' Picks which of the first two rows holds the torque limits and which the
                     ' angle limits, going by the description on row 0. If it contains "Ang"
                     ' anywhere, row 1 is torque and row 0 is angle; otherwise it is the reverse.
                     ' At least two rows are needed. With one, reading row 1 throws, the Catch
                     ' reports it, and cells not yet written keep the previous result's values.
-                    If m_temp Like "*Ang*" Then
+                    If m_ParameterType Like "*Ang*" Then
 
                         m_index_Torque = 1
                         m_index_angle = 0
